@@ -97,7 +97,7 @@ Public Class frmMain
             FillUploadListBox()
             AddLog("Konfiguration gelesen", "", TLSyncClient.clsLog.MsgType.Information)
         Catch ex As Exception
-            AddLog(ex.Message, ex.ToString, TLSyncClient.clsLog.MsgType.Errors)
+            AddLog(ex.Message, ex.ToString, TLSyncClient.clsLog.MsgType.Fehler)
         End Try
         Me.Refresh()
         ' Without a positive MandantNr, for example when the options dialog was cancelled, neither
@@ -218,7 +218,7 @@ Public Class frmMain
                 End If
             End If
         Catch Ex As Exception
-            AddLog(Ex.Message, Ex.ToString, TLSyncClient.clsLog.MsgType.Errors)
+            AddLog(Ex.Message, Ex.ToString, TLSyncClient.clsLog.MsgType.Fehler)
         End Try
     End Sub
 
@@ -229,10 +229,10 @@ Public Class frmMain
             If pFile.Exists Then
                 Me.RunSync(True, pFile)
             Else
-                Me.AddLog("Datei '" & pFile.Name & "' nicht gefunden!", pFile.FullName, TLSyncClient.clsLog.MsgType.Errors)
+                Me.AddLog("Datei '" & pFile.Name & "' nicht gefunden!", pFile.FullName, TLSyncClient.clsLog.MsgType.Fehler)
             End If
         Catch ex As Exception
-            Me.AddLog("Fehler beim Lesen der Datei '" & pFile.Name & "'!", pFile.FullName, TLSyncClient.clsLog.MsgType.Errors)
+            Me.AddLog("Fehler beim Lesen der Datei '" & pFile.Name & "'!", pFile.FullName, TLSyncClient.clsLog.MsgType.Fehler)
         End Try
     End Sub
 
@@ -261,20 +261,20 @@ Public Class frmMain
                             Dim pStatusText As String
                             Dim pStatusType As TLSyncClient.clsLog.MsgType = TLSyncClient.clsLog.MsgType.Information
                             ' 403 must be checked before "Is < 500". For example, 404 falls to the
-                            ' third case and is logged as Errors, while 403 is logged as
-                            ' Authorization.
+                            ' third case and is logged as Fehler, while 403 is logged as
+                            ' Berechtigung.
                             Select Case pStatus.Data
                                 Case Is < 400
                                     pStatusType = TLSyncClient.clsLog.MsgType.Information
                                     pStatusText = "==-- STATUS - Information --=="
                                 Case 403
-                                    pStatusType = TLSyncClient.clsLog.MsgType.Authorization
+                                    pStatusType = TLSyncClient.clsLog.MsgType.Berechtigung
                                     pStatusText = "==-- STATUS - Zugriff verweigert --=="
                                 Case Is < 500
-                                    pStatusType = TLSyncClient.clsLog.MsgType.Errors
+                                    pStatusType = TLSyncClient.clsLog.MsgType.Fehler
                                     pStatusText = "==-- STATUS - Fehler --=="
                                 Case Else
-                                    pStatusType = TLSyncClient.clsLog.MsgType.Errors
+                                    pStatusType = TLSyncClient.clsLog.MsgType.Fehler
                                     pStatusText = "==-- STATUS - Server Fehler --=="
                             End Select
                             Me.AddLog(pStatusText, "Status " & pStatus.DataBez & vbNewLine & vbNewLine & pStatus.Text, pStatusType)
@@ -284,7 +284,7 @@ Public Class frmMain
                     Next eItem
                     bSave = bSave Or pSyncTL.SyncBody.CommandList.Count > 1
                 Else
-                    Me.AddLog("==-- Unknown Error --==", pR, TLSyncClient.clsLog.MsgType.Errors)
+                    Me.AddLog("==-- Unknown Error --==", pR, TLSyncClient.clsLog.MsgType.Fehler)
                 End If
             End If
             If bSave Then
@@ -293,12 +293,12 @@ Public Class frmMain
                 Me.AddLog("Empfangen: " & SaveFileInfo.Name, SaveFileInfo.FullName & " gespeichert", TLSyncClient.clsLog.MsgType.Information)
             End If
         Catch ex As Exception
-            Me.AddLog(ex.Message, ex.ToString, TLSyncClient.clsLog.MsgType.Errors)
+            Me.AddLog(ex.Message, ex.ToString, TLSyncClient.clsLog.MsgType.Fehler)
 
         Finally
             ' Runs on success and on failure, so the end of the sync is always logged and the icon
             ' and cursor are always reset.
-            Me.AddLog("Synchronisation beendet", "", TLSyncClient.clsLog.MsgType.Finish)
+            Me.AddLog("Synchronisation beendet", "", TLSyncClient.clsLog.MsgType.Ende)
             Me.Set_ConnectIcon(TLSyncClient.ifProtocoll.eConnect.unknown)
             Me.Cursor = Cursors.Default
         End Try
@@ -356,8 +356,8 @@ Public Class frmMain
         Try
             Me.LogFile.WriteFile(pEntry)
         Catch ex As Exception
-            With Me.lvLog.Items.Insert(0, TLSyncClient.clsLog.MsgType.Errors.ToString, TLSyncClient.clsLog.MsgType.Errors.ToString)
-                .Tag = Val(TLSyncClient.clsLog.MsgType.Errors)
+            With Me.lvLog.Items.Insert(0, TLSyncClient.clsLog.MsgType.Fehler.ToString, TLSyncClient.clsLog.MsgType.Fehler.ToString)
+                .Tag = Val(TLSyncClient.clsLog.MsgType.Fehler)
                 .SubItems.Add(Now.ToShortDateString)
                 .SubItems.Add(Now.ToLongTimeString)
                 .SubItems.Add("Protokolleintrag konnte nicht geschrieben werden!")
@@ -496,13 +496,13 @@ Public Class frmMain
                             Me.AddLog("Verbindungstest erfolgreich!", pSyncTestResult, TLSyncClient.clsLog.MsgType.Information)
                             Me.AutoRun = True
                         Else
-                            Me.AddLog("Fehler bei Verbindungstest!", pStatus.DataBez, TLSyncClient.clsLog.MsgType.Errors)
+                            Me.AddLog("Fehler bei Verbindungstest!", pStatus.DataBez, TLSyncClient.clsLog.MsgType.Fehler)
                         End If
                     Else
-                        Me.AddLog("Fehler bei Verbindungstest!", pSyncTestResult, TLSyncClient.clsLog.MsgType.Errors)
+                        Me.AddLog("Fehler bei Verbindungstest!", pSyncTestResult, TLSyncClient.clsLog.MsgType.Fehler)
                     End If
                 Catch ex As Exception
-                    Me.AddLog("Fehler bei Verbindungstest!", pSyncTestResult & vbNewLine & vbNewLine & ex.ToString, TLSyncClient.clsLog.MsgType.Errors)
+                    Me.AddLog("Fehler bei Verbindungstest!", pSyncTestResult & vbNewLine & vbNewLine & ex.ToString, TLSyncClient.clsLog.MsgType.Fehler)
                 End Try
                 ' SyncTest receives this form as its protocol and may change the icon, so it is
                 ' reset after the test.
@@ -544,7 +544,7 @@ Public Class frmMain
                     Dim doc As New TLSyncClient.clsESyncTL(TLSyncClient.modSync.XMLSchemaURI(Me.Config, Nothing), "utf-8", myStream)
                 End If
             Catch Ex As Exception
-                AddLog(Ex.Message, Ex.ToString, TLSyncClient.clsLog.MsgType.Errors)
+                AddLog(Ex.Message, Ex.ToString, TLSyncClient.clsLog.MsgType.Fehler)
             End Try
         End If
     End Sub
@@ -577,7 +577,7 @@ Public Class frmMain
 
 #Region "Service"
     Private Sub btnService_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnService.Click
-        If Config.serviceAvailable Then
+        If Config.tlsynServiceAvailable Then
             ' The state comes from the Tag set by refresh_btnService and is not queried again
             ' here.
             Dim bStop As Boolean = Me.btnService.Tag = "running"
@@ -600,7 +600,7 @@ Public Class frmMain
     Private Sub refresh_btnService()
         ' The service button and the auto run button are mutually exclusive. The Tag is the
         ' running state btnService_Click relies on.
-        Me.btnService.Visible = Config.serviceAvailable
+        Me.btnService.Visible = Config.tlsynServiceAvailable
         Me.btnAutoRun.Visible = Not Me.btnService.Visible
         If Me.btnService.Visible Then
             Me.btnService.Visible = True

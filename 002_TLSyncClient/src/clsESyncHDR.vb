@@ -5,6 +5,10 @@
 Public Class clsESyncHdr
     Inherits clsElementBase
 
+    Public Sub New(ByVal pDataRow As DataRow)
+        MyBase.New(pDataRow)
+    End Sub
+
     Protected Overrides Sub Initialization()
         MsgID = 0
     End Sub

@@ -44,6 +44,7 @@ Public Class clsLog
         Fehler = 4
         Berechtigung = 5
         Frage = 6
+        Debug = 7
     End Enum
 
     Public Sub WriteFile(pEntry As clsLogEntry)
@@ -68,48 +69,51 @@ Public Class clsLog
 
     Private _LogEntries As Collection
 
+    ''' <summary>
+    ''' Reads the lines that WriteFile writes, one entry a line: "Source date time Type - Message:
+    ''' Details". The type is read by its name, and "/n" in the details becomes a line break again.
+    ''' The details start at the first ": " after the message's start.
+    ''' </summary>
     Public Function ReadFile(pStream As Stream) As Boolean
         Dim LogFile As New StreamReader(pStream)
 
         LogFile.BaseStream.Seek(0, SeekOrigin.Begin)
         _LogEntries = New Collection
 
-        Dim ZeilenNr As Long = 0
         Dim Zeile As String
-        Dim Teile As Object
+        Dim Teile() As String
         Dim Entry As clsLogEntry = Nothing
 
         While LogFile.Peek > -1
             Zeile = LogFile.ReadLine
-            ZeilenNr = ZeilenNr + 1
 
-            ' Expects blocks of header, message, details and a blank line. Extra detail lines step
-            ' the counter back, so a block still ends at the next blank line.
-            Select Case ZeilenNr Mod 4
-                Case 1
-                    Entry = New clsLogEntry
-                    Teile = Zeile.Split(" "c)
+            ' The header before " - " holds source, date, time and type; a line without it is
+            ' skipped.
+            Dim Trenner As Integer = Zeile.IndexOf(" - ")
+            If Trenner < 0 Then
+                Continue While
+            End If
+            Teile = Zeile.Substring(0, Trenner).Split(" "c)
 
-                    If UBound(Teile) <= 0 Then
-                        Continue While
-                    End If
+            If UBound(Teile) < 3 Then
+                Continue While
+            End If
 
-                    ' The first token is the type, the second and third are date and time.
-                    Entry.Type = Teile(0)
-                    Entry.LogDate = DateTime.Parse(Teile(1) & " " & Teile(2))
+            ' The first token is the source and the last the type; date and time lie between.
+            Entry = New clsLogEntry
+            Entry.Source = Teile(0)
+            Entry.Type = [Enum].Parse(GetType(MsgType), Teile(UBound(Teile)))
+            Entry.LogDate = DateTime.Parse(String.Join(" ", Teile, 1, UBound(Teile) - 1))
 
-                Case 2
-                    Entry.Message = Zeile
-                Case 3
-                    Entry.Details = Entry.Details & vbNewLine & Zeile.Replace("/n", vbNewLine)
-                Case 0
-                    If Zeile.Length > 0 Then
-                        Entry.Details = Entry.Details & vbNewLine & Zeile.Replace("/n", vbNewLine)
-                        ZeilenNr = ZeilenNr - 1
-                    Else
-                        _LogEntries.Add(Entry)
-                    End If
-            End Select
+            Dim Text As String = Zeile.Substring(Trenner + 3)
+            Dim Details As Integer = Text.IndexOf(": ")
+            If Details < 0 Then
+                Entry.Message = Text
+            Else
+                Entry.Message = Text.Substring(0, Details)
+                Entry.Details = Text.Substring(Details + 2).Replace("/n", vbNewLine)
+            End If
+            _LogEntries.Add(Entry)
         End While
 
         ' Closing the reader also closes the stream passed in.

@@ -10,7 +10,7 @@ Public Module modFunction
     ''' <summary>
     ''' Shared application data folder, so all users of the machine read the same config.xml.
     ''' </summary>
-    Private ReadOnly Property configPath() As String
+    Friend ReadOnly Property configPath() As String
         Get
             Return Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\Lorbevik\TLSync\"
         End Get
@@ -87,7 +87,7 @@ Public Module modFunction
                     End If
 
                     ' This fallback stays in memory; saveConfig above ran before it.
-                    If .runAs = clsConfig.eRunAs.Service And Not .tlsynServiceAvailable Then
+                    If .runAs = clsConfig.eRunAs.asService And Not .tlsynServiceAvailable Then
                         .runAs = clsConfig.eRunAs.manuell
                     End If
 
@@ -129,6 +129,14 @@ Public Module modFunction
 
 
     Public Sub LogError(pMethodBase As MethodBase, pMessage As String, pExc As Exception, pTyp As EventLogEntryType)
+        addEventLog(pMethodBase.Name & ": " & pMessage & vbNewLine & vbNewLine & pExc.ToString, pTyp)
+    End Sub
+
+    ''' <summary>
+    ''' Sends the file to the recycle bin.
+    ''' </summary>
+    Public Sub Recycle(pFileName As String)
+        FileIO.FileSystem.DeleteFile(pFileName, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
     End Sub
 
     ''' <summary>

@@ -179,12 +179,12 @@ Public Module modSync
         Catch ex As Exception
             Throw New TLSyncException("Fehler beim Syncronisieren!", ex)
         Finally
-            ' The connection icon is reset to None even when the call fails.
+            ' The connection icon is reset to unknown even when the call fails.
             If Not Proxy Is Nothing Then
                 Proxy.Dispose()
             End If
             If Not pParent Is Nothing Then
-                pParent.Set_ConnectIcon(ifProtocoll.eConnect.None)
+                pParent.Set_ConnectIcon(ifProtocoll.eConnect.unknown)
             End If
         End Try
     End Function
@@ -280,7 +280,7 @@ Public Module modSync
                 Proxy.Dispose()
             End If
             If Not pParent Is Nothing Then
-                pParent.Set_ConnectIcon(ifProtocoll.eConnect.None)
+                pParent.Set_ConnectIcon(ifProtocoll.eConnect.unknown)
             End If
 
         End Try
@@ -329,7 +329,7 @@ Public Module modSync
             If Not Proxy Is Nothing Then
                 Proxy.Dispose()
             End If
-            pParent.Set_ConnectIcon(ifProtocoll.eConnect.None)
+            pParent.Set_ConnectIcon(ifProtocoll.eConnect.unknown)
         End Try
     End Function
 
@@ -357,7 +357,7 @@ Public Module modSync
             If Not Proxy Is Nothing Then
                 Proxy.Dispose()
             End If
-            pParent.Set_ConnectIcon(ifProtocoll.eConnect.None)
+            pParent.Set_ConnectIcon(ifProtocoll.eConnect.unknown)
         End Try
 
     End Function

@@ -66,7 +66,7 @@ namespace TLSync_Service
 			bool flag = true;
 			if (this.Config.MandantNr > 0L)
 			{
-				if (this.Config.runAs == clsConfig.eRunAs.ServiceOnly)
+				if (this.Config.runAs == clsConfig.eRunAs.asService)
 				{
 					this.Logged("TLSync-Service Start ...", EventLogEntryType.Information);
 					string pRes = "";
@@ -89,19 +89,19 @@ namespace TLSync_Service
 							}
 							else
 							{
-								this.AddLog("Fehler bei Verbindungstest!", pDetails, clsLog.MsgType.Failure);
+								this.AddLog("Fehler bei Verbindungstest!", pDetails, clsLog.MsgType.Fehler);
 							}
 						}
 						else
 						{
-							this.AddLog("Fehler bei Verbindungstest!", pRes, clsLog.MsgType.Failure);
+							this.AddLog("Fehler bei Verbindungstest!", pRes, clsLog.MsgType.Fehler);
 						}
 					}
 					catch (Exception ex)
 					{
 						ProjectData.SetProjectError(ex);
 						Exception ex2 = ex;
-						this.AddLog("Fehler bei Verbindungstest!", pRes + "\r\n\r\n" + ex2.ToString(), clsLog.MsgType.Failure);
+						this.AddLog("Fehler bei Verbindungstest!", pRes + "\r\n\r\n" + ex2.ToString(), clsLog.MsgType.Fehler);
 						ProjectData.ClearProjectError();
 					}
 					// Polling continues only after a successful connection test.
@@ -241,7 +241,7 @@ namespace TLSync_Service
 									string pMessage;
 									int code = (int)status.Data;
 									// 403 is checked before the general 4xx branch so it is logged
-									// as Auth. Example: 404 -> Failure, 503 -> Server error.
+									// as Berechtigung. Example: 404 -> Fehler, 503 -> Server error.
 									if (code < 400)
 									{
 										pType = clsLog.MsgType.Information;
@@ -249,17 +249,17 @@ namespace TLSync_Service
 									}
 									else if (code == 403)
 									{
-										pType = clsLog.MsgType.Auth;
+										pType = clsLog.MsgType.Berechtigung;
 										pMessage = "==-- STATUS - Zugriff verweigert --==";
 									}
 									else if (code < 500)
 									{
-										pType = clsLog.MsgType.Failure;
+										pType = clsLog.MsgType.Fehler;
 										pMessage = "==-- STATUS - Fehler --==";
 									}
 									else
 									{
-										pType = clsLog.MsgType.Failure;
+										pType = clsLog.MsgType.Fehler;
 										pMessage = "==-- STATUS - Server Fehler --==";
 									}
 									this.AddLog(pMessage, "Status " + status.DataBez() + "\r\n\r\n" + status.Text, pType);
@@ -274,7 +274,7 @@ namespace TLSync_Service
 						}
 						else
 						{
-							this.AddLog("==-- Unknown Error --==", text, clsLog.MsgType.Failure);
+							this.AddLog("==-- Unknown Error --==", text, clsLog.MsgType.Fehler);
 						}
 					}
 					if (flag)
@@ -289,13 +289,13 @@ namespace TLSync_Service
 			{
 				ProjectData.SetProjectError(ex);
 				Exception ex2 = ex;
-				this.AddLog(ex2.Message, ex2.ToString(), clsLog.MsgType.Failure);
+				this.AddLog(ex2.Message, ex2.ToString(), clsLog.MsgType.Fehler);
 				ProjectData.ClearProjectError();
 			}
 			finally
 			{
 				// An End entry always closes the run, even after an exception.
-				this.AddLog("Synchronisation beendet", "", clsLog.MsgType.End);
+				this.AddLog("Synchronisation beendet", "", clsLog.MsgType.Ende);
 			}
 		}
 
@@ -304,7 +304,7 @@ namespace TLSync_Service
 		}
 
 		/// <summary>
-		/// Falls back to the event log if the file write fails. Only Information, Warning and Auth
+		/// Falls back to the event log if the file write fails. Only Information, Warnung and Berechtigung
 		/// map to their own entry types; every other type becomes Information.
 		/// </summary>
 		public void AddLog(string pMessage, string pDetails, clsLog.MsgType pType)
@@ -324,10 +324,10 @@ namespace TLSync_Service
 				case clsLog.MsgType.Information:
 					pType2 = EventLogEntryType.Information;
 					break;
-				case clsLog.MsgType.Warning:
+				case clsLog.MsgType.Warnung:
 					pType2 = EventLogEntryType.Warning;
 					break;
-				case clsLog.MsgType.Auth:
+				case clsLog.MsgType.Berechtigung:
 					pType2 = EventLogEntryType.FailureAudit;
 					break;
 				default:
