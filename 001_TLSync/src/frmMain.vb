@@ -381,21 +381,23 @@ Public Class frmMain
                 Me.lvLog.Items.Clear()
                 _LogDate = .LogDate.ToShortDateString()
             End If
-            Dim _lvi As ListViewItem
-            ' AddlvLog may have cleared the list on a date change and removed the error row.
-            ' Inserting at index 1 into a list with fewer than one item would fail, so the entry
-            ' is appended instead.
-            If Me.lvLog.Items.Count <= 1 And pIndex > 0 Then
-                _lvi = Me.lvLog.Items.Add(pEntry.Type.ToString, pEntry.Type.ToString)
-            Else
-                _lvi = Me.lvLog.Items.Insert(pIndex, pEntry.Type.ToString, pEntry.Type.ToString)
-            End If
+            ' The row gets its subitems before it goes into the list, because a column-click
+            ' sorter compares the new row at once.
+            Dim _lvi As New ListViewItem(pEntry.Type.ToString, pEntry.Type.ToString)
             With _lvi
                 .SubItems.Add(pEntry.LogDate.ToShortDateString)
                 .SubItems.Add(pEntry.LogDate.ToLongTimeString)
                 .SubItems.Add(pEntry.Message)
                 .SubItems.Add(pEntry.Details)
             End With
+            ' AddlvLog may have cleared the list on a date change and removed the error row.
+            ' Inserting at index 1 into a list with fewer than one item would fail, so the entry
+            ' is appended instead.
+            If Me.lvLog.Items.Count <= 1 And pIndex > 0 Then
+                Me.lvLog.Items.Add(_lvi)
+            Else
+                Me.lvLog.Items.Insert(pIndex, _lvi)
+            End If
         End With
     End Sub
 
@@ -566,7 +568,7 @@ Public Class frmMain
     End Sub
 
     Private Sub mnuHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHelp.Click
-        Help.ShowHelp(Me, Me.HelpProvider1.HelpNamespace, HelpNavigator.TableOfContents)
+        Help.ShowHelp(Me, Me.HelpProvider1.HelpNamespace)
     End Sub
 
 #Region " Testbereich "

@@ -1,0 +1,16 @@
+#!/usr/bin/env bash
+# Starts a TLSync program under Mono (build first: dotnet build TLSync.sln):
+#   bash start.sh window [-autorun]   the window
+#   bash start.sh stub [PORT]         the web-service stand-in (default port 18080)
+# It sets up what Windows has and Mono lacks: the folder of config.xml, the Run key of the
+# autostart entry, backslash paths (MONO_IOMAP) and stubs/ on the PATH.
+set -u
+cd "$(dirname "$0")"
+mkdir -p /usr/share/Lorbevik/TLSync ~/.mono/registry/CurrentUser/software/microsoft/windows/currentversion/run
+export MONO_IOMAP=all PATH="$PWD/stubs:$PATH" MONO_HELP_VIEWER=${MONO_HELP_VIEWER:-xdg-open}
+what=${1:-window}; shift
+case "$what" in
+  window) exec mono 001_TLSync/src/bin/Debug/net48/TLSync.exe "$@" ;;
+  stub) exec mono stubs/wsTLSync/bin/Debug/net48/wsTLSyncStub.exe "${1:-18080}" stubs/wsTLSync/data.xml 002_TLSyncClient/src/xml/syncTL.xsd ;;
+  *) echo "usage: bash start.sh window [-autorun] | stub [PORT]"; exit 2 ;;
+esac
