@@ -1,26 +1,10 @@
-''' <summary>
-''' config.xml lives in the machine's shared folder; each test puts back what was there.
-''' </summary>
 Public Class ConfigTests
     Implements IDisposable
 
-    Private ReadOnly ConfigFile As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "Lorbevik", "TLSync", "config.xml")
-    Private ReadOnly Saved As Byte()
-
-    Public Sub New()
-        Directory.CreateDirectory(Path.GetDirectoryName(ConfigFile))
-        If File.Exists(ConfigFile) Then
-            Saved = File.ReadAllBytes(ConfigFile)
-            File.Delete(ConfigFile)
-        End If
-    End Sub
+    Private ReadOnly Machine As New TestEnvironment
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        If Saved Is Nothing Then
-            File.Delete(ConfigFile)
-        Else
-            File.WriteAllBytes(ConfigFile, Saved)
-        End If
+        Machine.Dispose()
     End Sub
 
     <Fact>
@@ -75,7 +59,7 @@ Public Class ConfigTests
 
     <Fact>
     Public Sub ReturnRealDirForNamedBlankAndMissingFolders()
-        Dim Dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath, Path.GetRandomFileName)).FullName
+        Dim Dir As String = TestEnvironment.NewDir()
         Assert.Equal(Dir & Path.DirectorySeparatorChar, clsConfig.ReturnRealDir(Dir))
         Assert.True(Directory.Exists(clsConfig.ReturnRealDir("")))
         Assert.ThrowsAny(Of Exception)(Function() clsConfig.ReturnRealDir(Path.Combine(Dir, "fehlt")))

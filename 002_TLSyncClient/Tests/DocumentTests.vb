@@ -35,7 +35,7 @@ Public Class DocumentTests
         Assert.Equal(4L, Status.CmdRef)
         Assert.IsType(Of clsEAlert)(Doc.SyncBody.CommandList.GetByIndex(1))
 
-        Dim Dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath, Path.GetRandomFileName)).FullName
+        Dim Dir As String = TestEnvironment.NewDir()
         Dim Saved As String = File.ReadAllText(Doc.SaveFile(Dir))
         Assert.True(File.Exists(Path.Combine(Dir, "T1_1.xml")))
         Assert.Contains("<VEvent>", Saved)

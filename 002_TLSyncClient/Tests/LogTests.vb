@@ -2,7 +2,7 @@ Public Class LogTests
 
     <Fact>
     Public Sub LogWrittenByWriteFileReadsBack()
-        Dim Dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath, Path.GetRandomFileName)).FullName
+        Dim Dir As String = TestEnvironment.NewDir()
         Dim Log As New clsLog(Dir)
         Dim Zeit As New DateTime(2026, 3, 4, 5, 6, 7)
         Log.WriteFile(New clsLogEntry("TLSync", Zeit, "Synchronisation gestartet", "", clsLog.MsgType.Start))

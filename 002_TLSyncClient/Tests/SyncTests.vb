@@ -1,13 +1,12 @@
 Imports System.Threading
 Imports TLSyncClient.wsTLSync
+Imports TLSyncClient.Tests.TestEnvironment
 
 ''' <summary>
 ''' Runs modSync and the proxy against the web-service stand-in (stubs/wsTLSync), which
-''' build-and-test.sh starts at TLSYNC_URL with stubs/wsTLSync/data.xml.
+''' build-and-test.sh starts with stubs/wsTLSync/data.xml.
 ''' </summary>
 Public Class SyncTests
-
-    Public Shared ReadOnly URL As String = If(Environment.GetEnvironmentVariable("TLSYNC_URL"), "http://127.0.0.1:18080/tlsync/")
 
     Private Class Protokoll
         Implements ifProtocoll
@@ -18,24 +17,6 @@ Public Class SyncTests
             Log.Add(pMessage)
         End Sub
     End Class
-
-    Private Shared Function NewDir() As String
-        Return Directory.CreateDirectory(Path.Combine(Path.GetTempPath, Path.GetRandomFileName)).FullName
-    End Function
-
-    ''' <summary>praxis-a (7) with user mueller, or praxis-b (8) with user schmidt; password "geheim".</summary>
-    Private Shared Function NewConfig(Optional pMandantNr As Long = 7) As clsConfig
-        Dim Config As New clsConfig
-        Config.WebServiceURL = URL
-        Config.MandantNr = pMandantNr
-        Config.User = If(pMandantNr = 8, "schmidt", "mueller")
-        Config.PasswordSet("geheim")
-        Config.SessionPrefix = "TL"
-        Config.SyncTarget = pMandantNr & "_" & Config.User.ToUpper
-        Config.DownloadDir = NewDir()
-        Config.ArchiveDir = NewDir()
-        Return Config
-    End Function
 
     Private Shared Function FirstStatus(pConfig As clsConfig, pXML As String) As clsEStatus
         Return GetSyncTLFromString(pConfig, pXML, Nothing).SyncBody.CommandList.GetByIndex(0)

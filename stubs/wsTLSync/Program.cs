@@ -212,7 +212,7 @@ static class Program
 				new XElement(Doc + "SessionID", session), new XElement(Doc + "MsgID", msgId),
 				new XElement(Doc + "Target", new XElement(Doc + "LocURI", target), new XElement(Doc + "LocName", target)),
 				new XElement(Doc + "Source", new XElement(Doc + "LocURI", "wsTLSync"), new XElement(Doc + "LocName", "wsTLSync"))),
-			new XElement(Doc + "SyncBody", body)).ToString();
+			new XElement(Doc + "SyncBody", body)).ToString(SaveOptions.DisableFormatting);
 	}
 
 	static string Envelope(XElement content)
