@@ -378,7 +378,8 @@ namespace TLSync_Service
 		{
 			this.srvTimer = new Timer();
 			this.srvTimer.BeginInit();
-			this.srvTimer.Enabled = true;
+			// Off until OnStart's connection test answers 200.
+			this.srvTimer.Enabled = false;
 			this.ServiceName = "TLSync Service";
 			this.srvTimer.EndInit();
 		}
