@@ -212,10 +212,11 @@ Public Class frmMain
 
             If openFileDialog1.ShowDialog() = DialogResult.OK Then
                 Me.tbXMLUpload.Text = openFileDialog1.FileName
-                Dim myStream As System.IO.Stream = openFileDialog1.OpenFile()
-                If Not (myStream Is Nothing) Then
-                    Dim doc As New TLSyncClient.clsESyncTL(TLSyncClient.modSync.XMLSchemaURI(Me.Config, Nothing), "utf-8", myStream)
-                End If
+                Using myStream As System.IO.Stream = openFileDialog1.OpenFile()
+                    If Not (myStream Is Nothing) Then
+                        Dim doc As New TLSyncClient.clsESyncTL(TLSyncClient.modSync.XMLSchemaURI(Me.Config, Nothing), "utf-8", myStream)
+                    End If
+                End Using
             End If
         Catch Ex As Exception
             AddLog(Ex.Message, Ex.ToString, TLSyncClient.clsLog.MsgType.Fehler)
@@ -257,7 +258,7 @@ Public Class frmMain
                     Dim eItem As DictionaryEntry
                     For Each eItem In pSyncTL.SyncBody.CommandList
                         If TypeOf eItem.Value Is TLSyncClient.clsEStatus Then
-                            Dim pStatus As TLSyncClient.clsEStatus = pSyncTL.SyncBody.CommandList.GetByIndex(0)
+                            Dim pStatus As TLSyncClient.clsEStatus = eItem.Value
                             Dim pStatusText As String
                             Dim pStatusType As TLSyncClient.clsLog.MsgType = TLSyncClient.clsLog.MsgType.Information
                             ' 403 must be checked before "Is < 500". For example, 404 falls to the
@@ -417,15 +418,20 @@ Public Class frmMain
         If openFileDialog1.ShowDialog() = DialogResult.OK Then
             myStream = openFileDialog1.OpenFile()
             If Not (myStream Is Nothing) Then
-                Me.sbpStatus.Text = "Log: " & openFileDialog1.FileName
-                ' Opened log files may span several days, so the date column is made visible.
-                Me.lvLog.Columns(1).Width = 60
-                If LogFile.ReadFile(myStream) Then
-                    Dim pEntry As TLSyncClient.clsLogEntry
-                    For Each pEntry In LogFile.LogEntries
-                        AddlvLog(pEntry)
-                    Next pEntry
-                End If
+                Using myStream
+                    Me.sbpStatus.Text = "Log: " & openFileDialog1.FileName
+                    ' Opened log files may span several days, so the date column is made visible,
+                    ' and the list is emptied once, not on each new date.
+                    Me.lvLog.Columns(1).Width = 60
+                    If LogFile.ReadFile(myStream) Then
+                        Me.lvLog.Items.Clear()
+                        Dim pEntry As TLSyncClient.clsLogEntry
+                        For Each pEntry In LogFile.LogEntries
+                            _LogDate = pEntry.LogDate.ToShortDateString()
+                            AddlvLog(pEntry)
+                        Next pEntry
+                    End If
+                End Using
             End If
         End If
     End Sub
@@ -541,10 +547,11 @@ Public Class frmMain
             Try
                 Dim pFile As IO.FileInfo = Me.lbUpload.SelectedItem
                 Me.tbXMLUpload.Text = pFile.FullName
-                Dim myStream As System.IO.FileStream = pFile.Open(System.IO.FileMode.Open)
-                If Not (myStream Is Nothing) Then
-                    Dim doc As New TLSyncClient.clsESyncTL(TLSyncClient.modSync.XMLSchemaURI(Me.Config, Nothing), "utf-8", myStream)
-                End If
+                Using myStream As System.IO.FileStream = pFile.Open(System.IO.FileMode.Open)
+                    If Not (myStream Is Nothing) Then
+                        Dim doc As New TLSyncClient.clsESyncTL(TLSyncClient.modSync.XMLSchemaURI(Me.Config, Nothing), "utf-8", myStream)
+                    End If
+                End Using
             Catch Ex As Exception
                 AddLog(Ex.Message, Ex.ToString, TLSyncClient.clsLog.MsgType.Fehler)
             End Try

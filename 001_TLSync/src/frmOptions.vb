@@ -135,7 +135,7 @@ Public Class frmOptions
 
                 .VDirName = tbVDirName.Text
                 .User = tbUser.Text
-                ' Val of "unbekannt" or of an empty box is 0. Load then shows 0 as an empty box.
+                ' Validation_WebService lets only a number above 0 through.
                 .MandantNr = CLng(Val(tbMandanNr.Text))
                 ' Only a changed box overwrites the stored password; the placeholder keeps the
                 ' existing one.
@@ -197,6 +197,8 @@ Public Class frmOptions
             Me.Close()
 
         Catch ex As Exception
+            ' Nothing was saved, so the dialog stays open instead of closing with OK.
+            DialogResult = Windows.Forms.DialogResult.None
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.ToString, MsgBoxStyle.Critical, "Fehler beim Speichern der Config.ini")
         Finally
             Cursor = Cursors.Default
@@ -287,8 +289,8 @@ Public Class frmOptions
             Msg = "Bitte geben Sie Ihren Systemnamen ein!"
             Validation_WebService = False
         End If
-        ' "unbekannt" evaluates to 0 here, not below 0.
-        If Validation_WebService And Val(tbMandanNr.Text) < 0 Then
+        ' "unbekannt" and an empty box evaluate to 0 here.
+        If Validation_WebService And Val(tbMandanNr.Text) <= 0 Then
             Msg = "Der Systemnamen konnte nicht gefunden werden."
             Validation_WebService = False
         End If
@@ -328,7 +330,7 @@ Public Class frmOptions
 
             Dim sTmp As String
 
-            ' The user name is sent in lower case. The system number falls back to 0 as in Save.
+            ' The user name is sent in lower case. "unbekannt" or an empty number box gives 0.
             sTmp = LoginTest(Config _
                              , tbVDirName.Text _
                              , CLng(Val(tbMandanNr.Text)) _

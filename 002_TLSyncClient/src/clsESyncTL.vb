@@ -165,12 +165,12 @@ Public Class clsESyncTL
         Try
             iTargetName = Me.SyncHdr.Target.LocName
 
-            Dim ichannel As IO.FileStream
             Dim iXMLtw As clsSyncTLTextWriter
-            ichannel = New FileStream(iFileName, FileMode.Create)
-            iXMLtw = New clsSyncTLTextWriter(ichannel, Me.SyncEncoding)
-            Me._ds.WriteXml(iXMLtw)
-            iXMLtw.Close()
+            Using ichannel As New FileStream(iFileName, FileMode.Create)
+                iXMLtw = New clsSyncTLTextWriter(ichannel, Me.SyncEncoding)
+                Me._ds.WriteXml(iXMLtw)
+                iXMLtw.Close()
+            End Using
 
             SaveFile = iFileName
         Catch ex As Exception

@@ -49,22 +49,23 @@ Public Class clsLog
 
     Public Sub WriteFile(pEntry As clsLogEntry)
         ' OpenOrCreate plus the seek to the end appends; existing entries are never truncated.
-        Dim File As New FileStream(FullFileName, FileMode.OpenOrCreate, FileAccess.ReadWrite)
-        Dim LogFile As New StreamWriter(File)
+        Using File As New FileStream(FullFileName, FileMode.OpenOrCreate, FileAccess.ReadWrite)
+            Dim LogFile As New StreamWriter(File)
 
-        LogFile.BaseStream.Seek(0, SeekOrigin.End)
+            LogFile.BaseStream.Seek(0, SeekOrigin.End)
 
-        LogFile.Write(pEntry.Source.ToString & " " & pEntry.LogDate.ToShortDateString & " " & pEntry.LogDate.ToLongTimeString & " " & pEntry.Type.ToString & " - " & pEntry.Message.Replace(vbNewLine, " "))
+            LogFile.Write(pEntry.Source.ToString & " " & pEntry.LogDate.ToShortDateString & " " & pEntry.LogDate.ToLongTimeString & " " & pEntry.Type.ToString & " - " & pEntry.Message.Replace(vbNewLine, " "))
 
-        ' Details are written only when non-blank; their line breaks become "/n" so the entry
-        ' stays on one line.
-        If Not isLeer(pEntry.Details.Replace(vbNewLine, "").Trim) Then
-            LogFile.Write(": " & pEntry.Details.Replace(vbNewLine, "/n"))
-        End If
-        LogFile.Write(vbNewLine)
+            ' Details are written only when non-blank; their line breaks become "/n" so the entry
+            ' stays on one line.
+            If Not isLeer(pEntry.Details.Replace(vbNewLine, "").Trim) Then
+                LogFile.Write(": " & pEntry.Details.Replace(vbNewLine, "/n"))
+            End If
+            LogFile.Write(vbNewLine)
 
-        LogFile.Flush()
-        LogFile.Close()
+            LogFile.Flush()
+            LogFile.Close()
+        End Using
     End Sub
 
     Private _LogEntries As Collection

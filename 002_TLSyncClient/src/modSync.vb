@@ -49,8 +49,7 @@ Public Module modSync
     End Function
 
     ''' <summary>
-    ''' Returns Nothing on any failure. Callers then fail when reading elements 0 and 1, and wrap
-    ''' that error.
+    ''' Passes any failure on as it is; callers wrap it with their own message.
     ''' </summary>
     Function GetSessionCode(pConfig As clsConfig, Optional pServiceURL As String = Nothing) As Integer()
         GetSessionCode = Nothing
@@ -61,6 +60,7 @@ Public Module modSync
             Proxy = New_svc_TLSync(pConfig, pServiceURL)
             GetSessionCode = Proxy.GetSessionCode
         Catch ex As Exception
+            Throw
         Finally
             If Not Proxy Is Nothing Then
                 Proxy.Dispose()
@@ -232,7 +232,7 @@ Public Module modSync
                         Dim i As Integer = 0
                         Do While System.IO.File.Exists(newFile)
                             i = i + 1
-                            newFile = .ToString & pFileInfo.Name.Replace(pFileInfo.Extension, "_" & i.ToString & pFileInfo.Extension)
+                            newFile = .ToString & IO.Path.GetFileNameWithoutExtension(pFileInfo.Name) & "_" & i.ToString & pFileInfo.Extension
                         Loop
 
                         pFileInfo.MoveTo(newFile)

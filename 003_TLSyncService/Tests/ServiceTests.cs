@@ -76,12 +76,16 @@ public class ServiceTests : IDisposable
 	}
 
 	[Fact]
-	public void OnStartWithAGoodConfigSwitchesPollingOn()
+	public void OnStartWithAGoodConfigSwitchesPollingOnAndOnStopOff()
 	{
 		modFunction.saveConfig(config);
 		Call("OnStart", new object[] { new string[0] });
 		Assert.True(service.srvTimer.Enabled);
 		Assert.Contains("Information - Verbindungstest erfolgreich!: Status 200 - Success", Log());
+		// A tick that runs on while the service stops leaves polling off.
+		Call("OnStop");
+		Call("srvTimer_Elapsed", null, null);
+		Assert.False(service.srvTimer.Enabled);
 	}
 
 	[Fact]
@@ -90,6 +94,7 @@ public class ServiceTests : IDisposable
 		config.runAs = clsConfig.eRunAs.manuell;
 		modFunction.saveConfig(config);
 		string waiting = Upload("wartet.xml", 0);
+		Assert.False(service.srvTimer.Enabled);
 		Call("OnStart", new object[] { new string[0] });
 		Assert.False(service.srvTimer.Enabled);
 		Assert.True(File.Exists(waiting));

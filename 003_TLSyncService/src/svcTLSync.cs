@@ -24,6 +24,9 @@ namespace TLSync_Service
 		[AccessedThroughProperty("srvTimer")]
 		private Timer _srvTimer;
 
+		// Set by OnStop, so a tick that is still running doesn't switch polling on again.
+		private bool _stopped;
+
 		public svcTLSync()
 		{
 			this.InitializeComponent();
@@ -134,14 +137,15 @@ namespace TLSync_Service
 
 		protected override void OnStop()
 		{
+			this._stopped = true;
 			this.srvTimer.Enabled = false;
 			this.Logged("TLSync-Service Stoped", EventLogEntryType.Information);
 		}
 
 		private void srvTimer_Elapsed(object sender, ElapsedEventArgs e)
 		{
-			// Paused while a file is handled so ticks never overlap. The finally block always
-			// re-enables it, even after an error.
+			// Paused while a file is handled so ticks never overlap. The finally block re-enables
+			// it, even after an error, unless the service has stopped meanwhile.
 			this.srvTimer.Enabled = false;
 			try
 			{
@@ -193,7 +197,7 @@ namespace TLSync_Service
 			}
 			finally
 			{
-				this.srvTimer.Enabled = true;
+				this.srvTimer.Enabled = !this._stopped;
 			}
 		}
 
