@@ -586,7 +586,7 @@ Public Class frmMain
 
 #Region "Service"
     Private Sub btnService_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnService.Click
-        If Config.tlsynServiceAvailable Then
+        If Config.serviceAvailable Then
             ' The state comes from the Tag set by refresh_btnService and is not queried again
             ' here.
             Dim bStop As Boolean = Me.btnService.Tag = "running"
@@ -609,7 +609,7 @@ Public Class frmMain
     Private Sub refresh_btnService()
         ' The service button and the auto run button are mutually exclusive. The Tag is the
         ' running state btnService_Click relies on.
-        Me.btnService.Visible = Config.tlsynServiceAvailable
+        Me.btnService.Visible = Config.serviceAvailable
         Me.btnAutoRun.Visible = Not Me.btnService.Visible
         If Me.btnService.Visible Then
             Me.btnService.Visible = True

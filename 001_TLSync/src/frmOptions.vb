@@ -73,7 +73,7 @@ Public Class frmOptions
 
             'Verhindert Änderung der System-Einstellung als Win-User ohne Admin-Rechte
             lblNoAdmin.Visible = Not .isAdmin
-            rbService.Enabled = .tlsynServiceAvailable AndAlso .isAdmin
+            rbService.Enabled = .serviceAvailable AndAlso .isAdmin
             rbAutoRun.Checked = (.runAs = clsConfig.eRunAs.withAutoStart)
             rbService.Checked = (.runAs = clsConfig.eRunAs.asService)
             rbManuell.Checked = (.runAs = clsConfig.eRunAs.manuell)

@@ -26,10 +26,10 @@ Public Class ServiceControlTests
     Public Sub ServiceIsStartedAndStoppedThroughSc()
         Dim Exe As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "003_TLSyncService", "src", "bin", "Debug", "net48", "TLSyncService.exe"))
         Environment.SetEnvironmentVariable("SC_STATE_DIR", TestEnvironment.NewDir())
-        Assert.False(Config.tlsynServiceAvailable)
+        Assert.False(Config.serviceAvailable)
 
         Assert.Equal(0, SC("create ""TLSync Service"" binPath= " & Exe & " start= disabled"))
-        Assert.True(Config.tlsynServiceAvailable)
+        Assert.True(Config.serviceAvailable)
         Assert.False(Config.serviceRunning)
         Assert.Throws(Of TLSyncException)(Sub() Config.serviceStart())
 

@@ -147,7 +147,7 @@ Public Class clsConfig
         End Try
     End Function
 
-    <XmlIgnore()> Public ReadOnly Property tlsynServiceAvailable() As Boolean
+    <XmlIgnore()> Public ReadOnly Property serviceAvailable() As Boolean
         Get
             Return ServiceControl("query """ & SERVICE_NAME & """") = 0
         End Get

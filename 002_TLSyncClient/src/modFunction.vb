@@ -87,7 +87,7 @@ Public Module modFunction
                     End If
 
                     ' This fallback stays in memory; saveConfig above ran before it.
-                    If .runAs = clsConfig.eRunAs.asService And Not .tlsynServiceAvailable Then
+                    If .runAs = clsConfig.eRunAs.asService And Not .serviceAvailable Then
                         .runAs = clsConfig.eRunAs.manuell
                     End If
 
