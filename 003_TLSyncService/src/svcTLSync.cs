@@ -6,7 +6,6 @@ using System.IO;
 using System.Runtime.CompilerServices;
 using System.ServiceProcess;
 using System.Timers;
-using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
 using TLSyncClient;
 
@@ -65,51 +64,47 @@ namespace TLSync_Service
 
 		protected override void OnStart(string[] args)
 		{
-			// Holds "abort": only a reply whose first command is status 200 clears it.
-			bool flag = true;
+			// Only a reply whose first command is status 200 clears it.
+			bool abort = true;
 			if (this.Config.MandantNr > 0L)
 			{
 				if (this.Config.runAs == clsConfig.eRunAs.asService)
 				{
 					this.Logged("TLSync-Service Start ...", EventLogEntryType.Information);
-					string pRes = "";
+					string reply = "";
 					try
 					{
-						clsConfig config = this.Config;
-						ifProtocoll ifProtocoll = this;
-						pRes = modSync.SyncTest(config, ref ifProtocoll);
-						clsESyncTL sync = modSync.GetSyncTLFromString(this.Config, pRes, null);
+						ifProtocoll protocol = this;
+						reply = modSync.SyncTest(this.Config, ref protocol);
+						clsESyncTL sync = modSync.GetSyncTLFromString(this.Config, reply, null);
 						// Only the first command is checked. Any other reply shape is logged whole
 						// as a failed test.
 						if (sync.SyncBody.CommandList.Count > 0 && sync.SyncBody.CommandList.GetByIndex(0) is clsEStatus)
 						{
 							clsEStatus status = (clsEStatus)sync.SyncBody.CommandList.GetByIndex(0);
-							string pDetails = modFunction.Concatenate("Status " + Conversions.ToString(Conversion.Val(status.Data)) + " - " + status.DataBez(), status.Text, ": ");
+							string details = modFunction.Concatenate("Status " + ((int)status.Data).ToString() + " - " + status.DataBez(), status.Text, ": ");
 							if ((int)status.Data == 200)
 							{
-								flag = false;
-								this.AddLog("Verbindungstest erfolgreich!", pDetails, clsLog.MsgType.Information);
+								abort = false;
+								this.AddLog("Verbindungstest erfolgreich!", details, clsLog.MsgType.Information);
 							}
 							else
 							{
-								this.AddLog("Fehler bei Verbindungstest!", pDetails, clsLog.MsgType.Fehler);
+								this.AddLog("Fehler bei Verbindungstest!", details, clsLog.MsgType.Fehler);
 							}
 						}
 						else
 						{
-							this.AddLog("Fehler bei Verbindungstest!", pRes, clsLog.MsgType.Fehler);
+							this.AddLog("Fehler bei Verbindungstest!", reply, clsLog.MsgType.Fehler);
 						}
 					}
 					catch (Exception ex)
 					{
-						ProjectData.SetProjectError(ex);
-						Exception ex2 = ex;
-						this.AddLog("Fehler bei Verbindungstest!", pRes + "\r\n\r\n" + ex2.ToString(), clsLog.MsgType.Fehler);
-						ProjectData.ClearProjectError();
+						this.AddLog("Fehler bei Verbindungstest!", reply + "\r\n\r\n" + ex.ToString(), clsLog.MsgType.Fehler);
 					}
 					// Polling continues only after a successful connection test.
-					this.srvTimer.Enabled = !flag;
-					if (flag)
+					this.srvTimer.Enabled = !abort;
+					if (abort)
 					{
 						this.Logged("TLSync-Service abgebrochen - Details: " + this.LogFile.FullFileName, EventLogEntryType.Information);
 					}
@@ -127,7 +122,7 @@ namespace TLSync_Service
 			{
 				this.Logged("TLSync-Service nicht gestartet - bitte config.xml prüfen", EventLogEntryType.Warning);
 			}
-			if (flag)
+			if (abort)
 			{
 				// Any failed precondition (MandantNr <= 0, wrong runAs, failed test) stops the
 				// service again.
@@ -150,50 +145,37 @@ namespace TLSync_Service
 			try
 			{
 				DirectoryInfo uploadDir = new DirectoryInfo(clsConfig.ReturnRealDir(this.Config.UploadDir));
-				FileInfo fileInfo = null;
-				FileInfo[] files;
-				checked
+				FileInfo oldest = null;
+				// Picks the single file with the oldest LastWriteTimeUtc. On a tie the first
+				// one enumerated wins. With no files the tick does nothing.
+				foreach (FileInfo candidate in uploadDir.GetFiles("*.xml"))
 				{
-					// Picks the single file with the oldest LastWriteTimeUtc. On a tie the first
-					// one enumerated wins. With no files the tick does nothing.
-					files = uploadDir.GetFiles("*.xml");
-					FileInfo[] array = files;
-					for (int i = 0; i < array.Length; i++)
+					if (oldest == null || DateTime.Compare(oldest.LastWriteTimeUtc, candidate.LastWriteTimeUtc) > 0)
 					{
-						FileInfo fileInfo2 = array[i];
-						if (fileInfo == null || DateTime.Compare(fileInfo.LastWriteTimeUtc, fileInfo2.LastWriteTimeUtc) > 0)
-						{
-							fileInfo = fileInfo2;
-						}
+						oldest = candidate;
 					}
 				}
-				if (fileInfo != null)
+				if (oldest != null)
 				{
 					try
 					{
 						// Open and close at once to see whether another process still holds the
 						// file. An IOException skips it until the next tick.
-						fileInfo.Open(FileMode.Open).Close();
+						oldest.Open(FileMode.Open).Close();
 						// This path always uploads, so SyncReply is used.
-						this.RunSync(true, fileInfo);
+						this.RunSync(true, oldest);
 					}
-					catch (IOException ex)
+					catch (IOException)
 					{
-						ProjectData.SetProjectError(ex);
-						IOException ex2 = ex;
 						this.AddLog("Open faild", "", clsLog.MsgType.Information);
-						ProjectData.ClearProjectError();
 					}
 				}
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				ProjectData.SetProjectError(ex3);
-				Exception ex4 = ex3;
 				// Full details go to the log file; the event log only gets the log file's path.
-				this.AddLog("Fehler beim Ausführen von TLSync-Service!", ex4.ToString(), clsLog.MsgType.Debug);
+				this.AddLog("Fehler beim Ausführen von TLSync-Service!", ex.ToString(), clsLog.MsgType.Debug);
 				this.Logged("Fehler beim Ausführen von TLSync-Service!\r\n" + this.LogFile.FullFileName, EventLogEntryType.Error);
-				ProjectData.ClearProjectError();
 			}
 			finally
 			{
@@ -204,97 +186,84 @@ namespace TLSync_Service
 		/// <summary>
 		/// pUpload selects SyncReply (true) or SyncStart (false).
 		/// </summary>
-		private void RunSync(bool pUpload, FileInfo pExtra)
+		private void RunSync(bool pUpload, FileInfo pFileInfo)
 		{
 			try
 			{
-				this.AddLog("Synchronisation gestartet " + pExtra.Name, "", clsLog.MsgType.Debug);
-				string text;
+				this.AddLog("Synchronisation gestartet " + pFileInfo.Name, "", clsLog.MsgType.Debug);
+				string reply;
+				ifProtocoll protocol = this;
 				if (pUpload)
 				{
-					clsConfig config = this.Config;
-					ifProtocoll ifProtocoll = this;
-					text = modSync.SyncReply(config, pExtra, ref ifProtocoll);
+					reply = modSync.SyncReply(this.Config, pFileInfo, ref protocol);
 				}
 				else
 				{
-					clsConfig config = this.Config;
-					ifProtocoll ifProtocoll = this;
-					text = modSync.SyncStart(config, pExtra, ref ifProtocoll);
+					reply = modSync.SyncStart(this.Config, pFileInfo, ref protocol);
 				}
-				clsESyncTL sync = modSync.GetSyncTLFromString(this.Config, text, null);
-				bool flag = true;
-				checked
+				clsESyncTL sync = modSync.GetSyncTLFromString(this.Config, reply, null);
+				bool saveReply = true;
+				// The reply is saved unless MsgID is 0 and the reply holds just one command, a
+				// status. A MsgID-0 reply with no commands is logged as unknown and still
+				// saved.
+				if (sync.SyncHdr.MsgID == 0L)
 				{
-					// The reply is saved unless MsgID is 0 and the reply holds just one command, a
-					// status. A MsgID-0 reply with no commands is logged as unknown and still
-					// saved.
-					if (sync.SyncHdr.MsgID == 0L)
+					if (sync.SyncBody.CommandList.Count > 0)
 					{
-						if (sync.SyncBody.CommandList.Count > 0)
+						foreach (DictionaryEntry entry in sync.SyncBody.CommandList)
 						{
-							IDictionaryEnumerator enumerator = sync.SyncBody.CommandList.GetEnumerator();
-							while (enumerator.MoveNext())
+							if (entry.Value is clsEStatus)
 							{
-								object current = enumerator.Current;
-								DictionaryEntry dictionaryEntry = current == null ? default(DictionaryEntry) : (DictionaryEntry)current;
-								if (dictionaryEntry.Value is clsEStatus)
+								clsEStatus status = (clsEStatus)entry.Value;
+								clsLog.MsgType type = clsLog.MsgType.Information;
+								string message;
+								int code = (int)status.Data;
+								// 403 is checked before the general 4xx branch so it is logged
+								// as Berechtigung. Example: 404 -> Fehler, 503 -> Server error.
+								if (code < 400)
 								{
-									clsEStatus status = (clsEStatus)dictionaryEntry.Value;
-									clsLog.MsgType pType = clsLog.MsgType.Information;
-									string pMessage;
-									int code = (int)status.Data;
-									// 403 is checked before the general 4xx branch so it is logged
-									// as Berechtigung. Example: 404 -> Fehler, 503 -> Server error.
-									if (code < 400)
-									{
-										pType = clsLog.MsgType.Information;
-										pMessage = "==-- STATUS - Information --==";
-									}
-									else if (code == 403)
-									{
-										pType = clsLog.MsgType.Berechtigung;
-										pMessage = "==-- STATUS - Zugriff verweigert --==";
-									}
-									else if (code < 500)
-									{
-										pType = clsLog.MsgType.Fehler;
-										pMessage = "==-- STATUS - Fehler --==";
-									}
-									else
-									{
-										pType = clsLog.MsgType.Fehler;
-										pMessage = "==-- STATUS - Server Fehler --==";
-									}
-									this.AddLog(pMessage, "Status " + status.DataBez() + "\r\n\r\n" + status.Text, pType);
-									flag = false;
-									// Only the first status command is logged.
-									break;
+									type = clsLog.MsgType.Information;
+									message = "==-- STATUS - Information --==";
 								}
+								else if (code == 403)
+								{
+									type = clsLog.MsgType.Berechtigung;
+									message = "==-- STATUS - Zugriff verweigert --==";
+								}
+								else if (code < 500)
+								{
+									type = clsLog.MsgType.Fehler;
+									message = "==-- STATUS - Fehler --==";
+								}
+								else
+								{
+									type = clsLog.MsgType.Fehler;
+									message = "==-- STATUS - Server Fehler --==";
+								}
+								this.AddLog(message, "Status " + status.DataBez() + "\r\n\r\n" + status.Text, type);
+								saveReply = false;
+								// Only the first status command is logged.
+								break;
 							}
-							// Extra commands besides the status still carry data, so the reply is
-							// kept.
-							flag |= (sync.SyncBody.CommandList.Count > 1);
 						}
-						else
-						{
-							this.AddLog("==-- Unknown Error --==", text, clsLog.MsgType.Fehler);
-						}
+						// Extra commands besides the status still carry data, so the reply is
+						// kept.
+						saveReply |= (sync.SyncBody.CommandList.Count > 1);
 					}
-					if (flag)
+					else
 					{
-						string text2 = sync.SaveFile(clsConfig.ReturnRealDir(this.Config.DownloadDir));
-						FileInfo fileInfo = new FileInfo(text2);
-						this.AddLog("Empfangen: " + fileInfo.Name, fileInfo.FullName + " gespeichert", clsLog.MsgType.Information);
+						this.AddLog("==-- Unknown Error --==", reply, clsLog.MsgType.Fehler);
 					}
+				}
+				if (saveReply)
+				{
+					FileInfo savedFile = new FileInfo(sync.SaveFile(clsConfig.ReturnRealDir(this.Config.DownloadDir)));
+					this.AddLog("Empfangen: " + savedFile.Name, savedFile.FullName + " gespeichert", clsLog.MsgType.Information);
 				}
 			}
 			catch (Exception ex)
 			{
-				ProjectData.SetProjectError(ex);
-				Exception ex2 = ex;
-				this.AddLog(ex2.Message, ex2.ToString(), clsLog.MsgType.Fehler);
-				ProjectData.ClearProjectError();
+				this.AddLog(ex.Message, ex.ToString(), clsLog.MsgType.Fehler);
 			}
 			finally
 			{
@@ -313,39 +282,35 @@ namespace TLSync_Service
 		/// </summary>
 		public void AddLog(string pMessage, string pDetails, clsLog.MsgType pType)
 		{
-			clsLogEntry logEntry = new clsLogEntry("Service", DateAndTime.Now, pMessage, pDetails, pType);
+			clsLogEntry logEntry = new clsLogEntry("Service", DateTime.Now, pMessage, pDetails, pType);
 			try
 			{
 				this.LogFile.WriteFile(logEntry);
 			}
-			catch (Exception ex)
+			catch (Exception)
 			{
-				ProjectData.SetProjectError(ex);
-				Exception ex2 = ex;
-				EventLogEntryType pType2 = EventLogEntryType.Information;
+				EventLogEntryType eventType = EventLogEntryType.Information;
 				switch (pType)
 				{
 				case clsLog.MsgType.Information:
-					pType2 = EventLogEntryType.Information;
+					eventType = EventLogEntryType.Information;
 					break;
 				case clsLog.MsgType.Warnung:
-					pType2 = EventLogEntryType.Warning;
+					eventType = EventLogEntryType.Warning;
 					break;
 				case clsLog.MsgType.Berechtigung:
-					pType2 = EventLogEntryType.FailureAudit;
+					eventType = EventLogEntryType.FailureAudit;
 					break;
 				default:
-					pType2 = EventLogEntryType.Information;
+					eventType = EventLogEntryType.Information;
 					break;
 				}
-				this.Logged(pMessage + "\r\n" + pDetails, pType2);
-				ProjectData.ClearProjectError();
+				this.Logged(pMessage + "\r\n" + pDetails, eventType);
 			}
 		}
 
 		private void Logged(string pMessage, EventLogEntryType pType = EventLogEntryType.Information)
 		{
-			new EventLog();
 			// Binds to this service's EventLog property, so entries use the service name as
 			// source.
 			EventLog.WriteEntry(pMessage, pType);
@@ -400,17 +365,15 @@ namespace TLSync_Service
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set
 			{
-				ElapsedEventHandler value2 = new ElapsedEventHandler(this.srvTimer_Elapsed);
-				Timer timer = this._srvTimer;
-				if (timer != null)
+				ElapsedEventHandler handler = new ElapsedEventHandler(this.srvTimer_Elapsed);
+				if (this._srvTimer != null)
 				{
-					timer.Elapsed -= value2;
+					this._srvTimer.Elapsed -= handler;
 				}
 				this._srvTimer = value;
-				timer = this._srvTimer;
-				if (timer != null)
+				if (this._srvTimer != null)
 				{
-					timer.Elapsed += value2;
+					this._srvTimer.Elapsed += handler;
 				}
 			}
 		}
