@@ -4,7 +4,6 @@ using System.Configuration.Install;
 using System.Diagnostics;
 using System.Runtime.CompilerServices;
 using System.ServiceProcess;
-using Microsoft.VisualBasic.CompilerServices;
 
 namespace TLSync_Service
 {
@@ -47,8 +46,8 @@ namespace TLSync_Service
 			this.ServiceProcessInstaller1 = new ServiceProcessInstaller();
 			this.ServiceInstaller1 = new ServiceInstaller();
 			this.ServiceProcessInstaller1.Account = ServiceAccount.LocalSystem;
-			this.ServiceProcessInstaller1.Password = (string)null;
-			this.ServiceProcessInstaller1.Username = (string)null;
+			this.ServiceProcessInstaller1.Password = null;
+			this.ServiceProcessInstaller1.Username = null;
 			this.ServiceInstaller1.Description = "TLSync - Lorbevik Synchronisationsagent";
 			this.ServiceInstaller1.DisplayName = "TLSync Service";
 			this.ServiceInstaller1.ServiceName = "TLSync Service";
@@ -71,17 +70,15 @@ namespace TLSync_Service
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set
 			{
-				InstallEventHandler value2 = new InstallEventHandler(this.ServiceProcessInstaller1_AfterInstall);
-				ServiceProcessInstaller serviceProcessInstaller = this._ServiceProcessInstaller1;
-				if (serviceProcessInstaller != null)
+				InstallEventHandler afterInstall = new InstallEventHandler(this.ServiceProcessInstaller1_AfterInstall);
+				if (this._ServiceProcessInstaller1 != null)
 				{
-					serviceProcessInstaller.AfterInstall -= value2;
+					this._ServiceProcessInstaller1.AfterInstall -= afterInstall;
 				}
 				this._ServiceProcessInstaller1 = value;
-				serviceProcessInstaller = this._ServiceProcessInstaller1;
-				if (serviceProcessInstaller != null)
+				if (this._ServiceProcessInstaller1 != null)
 				{
-					serviceProcessInstaller.AfterInstall += value2;
+					this._ServiceProcessInstaller1.AfterInstall += afterInstall;
 				}
 			}
 		}
@@ -95,20 +92,18 @@ namespace TLSync_Service
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set
 			{
-				InstallEventHandler value2 = new InstallEventHandler(this.ServiceInstaller1_AfterInstall);
-				InstallEventHandler value3 = new InstallEventHandler(this.ServiceInstaller1_AfterUninstall);
-				ServiceInstaller serviceInstaller = this._ServiceInstaller1;
-				if (serviceInstaller != null)
+				InstallEventHandler afterInstall = new InstallEventHandler(this.ServiceInstaller1_AfterInstall);
+				InstallEventHandler afterUninstall = new InstallEventHandler(this.ServiceInstaller1_AfterUninstall);
+				if (this._ServiceInstaller1 != null)
 				{
-					serviceInstaller.AfterInstall -= value2;
-					serviceInstaller.AfterUninstall -= value3;
+					this._ServiceInstaller1.AfterInstall -= afterInstall;
+					this._ServiceInstaller1.AfterUninstall -= afterUninstall;
 				}
 				this._ServiceInstaller1 = value;
-				serviceInstaller = this._ServiceInstaller1;
-				if (serviceInstaller != null)
+				if (this._ServiceInstaller1 != null)
 				{
-					serviceInstaller.AfterInstall += value2;
-					serviceInstaller.AfterUninstall += value3;
+					this._ServiceInstaller1.AfterInstall += afterInstall;
+					this._ServiceInstaller1.AfterUninstall += afterUninstall;
 				}
 			}
 		}
@@ -130,21 +125,16 @@ namespace TLSync_Service
 		{
 			try
 			{
-				string text = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData);
-				text += "\\Lorbevik\\TLSync\\config.xml";
-				System.IO.FileInfo fileInfo = new System.IO.FileInfo(text);
-				if (fileInfo.Exists)
+				System.IO.FileInfo configFile = new System.IO.FileInfo(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + "\\Lorbevik\\TLSync\\config.xml");
+				if (configFile.Exists)
 				{
-					fileInfo.Delete();
+					configFile.Delete();
 				}
 			}
-			catch (Exception ex)
+			catch (Exception)
 			{
 				// Errors are swallowed so that deleting the config can never make the uninstall
 				// fail.
-				ProjectData.SetProjectError(ex);
-				Exception ex2 = ex;
-				ProjectData.ClearProjectError();
 			}
 		}
 
