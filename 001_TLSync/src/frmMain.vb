@@ -245,13 +245,13 @@ Public Class frmMain
             Me.Cursor = Cursors.WaitCursor
             Me.Set_ConnectIcon(TLSyncClient.ifProtocoll.eConnect.online)
             Me.AddLog("Synchronisation gestartet", "", TLSyncClient.clsLog.MsgType.Start)
-            Dim pR As String
+            Dim pReply As String
             If pUpload Then
-                pR = TLSyncClient.modSync.SyncReply(Me.Config, pExtra, Me)
+                pReply = TLSyncClient.modSync.SyncReply(Me.Config, pExtra, Me)
             Else
-                pR = TLSyncClient.modSync.SyncStart(Me.Config, pExtra, Me)
+                pReply = TLSyncClient.modSync.SyncStart(Me.Config, pExtra, Me)
             End If
-            Dim pSyncTL As TLSyncClient.clsESyncTL = TLSyncClient.modSync.GetSyncTLFromString(Me.Config, pR, Nothing)
+            Dim pSyncTL As TLSyncClient.clsESyncTL = TLSyncClient.modSync.GetSyncTLFromString(Me.Config, pReply, Nothing)
             Dim bSave As Boolean = True
             If pSyncTL.SyncHdr.MsgID = 0 Then
                 If pSyncTL.SyncBody.CommandList.Count > 0 Then
@@ -285,7 +285,7 @@ Public Class frmMain
                     Next eItem
                     bSave = bSave Or pSyncTL.SyncBody.CommandList.Count > 1
                 Else
-                    Me.AddLog("==-- Unknown Error --==", pR, TLSyncClient.clsLog.MsgType.Fehler)
+                    Me.AddLog("==-- Unknown Error --==", pReply, TLSyncClient.clsLog.MsgType.Fehler)
                 End If
             End If
             If bSave Then

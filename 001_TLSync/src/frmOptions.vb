@@ -328,10 +328,10 @@ Public Class frmOptions
                 Password = Config.MD5CryptPassword(tbPassword.Text)
             End If
 
-            Dim sTmp As String
+            Dim sReply As String
 
             ' The user name is sent in lower case. "unbekannt" or an empty number box gives 0.
-            sTmp = LoginTest(Config _
+            sReply = LoginTest(Config _
                              , tbVDirName.Text _
                              , CLng(Val(tbMandanNr.Text)) _
                              , tbUser.Text.ToLower _
@@ -342,19 +342,19 @@ Public Class frmOptions
                              )
 
             Try
-                Dim obj As clsESyncTL = TLSyncClient.modSync.GetSyncTLFromString(Config, sTmp, tbWebServiceURL.Text)
+                Dim oSyncTL As clsESyncTL = TLSyncClient.modSync.GetSyncTLFromString(Config, sReply, tbWebServiceURL.Text)
                 ' A status reply is only recognised when the first command is a clsEStatus; any
                 ' other reply is shown as raw text.
-                If obj.SyncBody.CommandList.Count > 0 AndAlso TypeOf obj.SyncBody.CommandList.GetByIndex(0) Is TLSyncClient.clsEStatus Then
-                    Dim EStatus As clsEStatus = CType(obj.SyncBody.CommandList.GetByIndex(0), clsEStatus)
+                If oSyncTL.SyncBody.CommandList.Count > 0 AndAlso TypeOf oSyncTL.SyncBody.CommandList.GetByIndex(0) Is TLSyncClient.clsEStatus Then
+                    Dim EStatus As clsEStatus = CType(oSyncTL.SyncBody.CommandList.GetByIndex(0), clsEStatus)
                     MsgBox("Status " & Val(EStatus.Data) & " - " & EStatus.DataBez & vbCrLf & vbCrLf & EStatus.Text, _
                                 MsgBoxStyle.Information, "WebService TLSync")
                 Else
-                    MsgBox(sTmp, MsgBoxStyle.Exclamation, "WebService TLSync")
+                    MsgBox(sReply, MsgBoxStyle.Exclamation, "WebService TLSync")
                 End If
             Catch ex As Exception
                 ' A reply that cannot be parsed is shown raw, together with the exception.
-                MsgBox(sTmp & vbCrLf & vbCrLf & ex.ToString, MsgBoxStyle.Critical, ex.Message)
+                MsgBox(sReply & vbCrLf & vbCrLf & ex.ToString, MsgBoxStyle.Critical, ex.Message)
             End Try
 
         Catch ex As Exception
