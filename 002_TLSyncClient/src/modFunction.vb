@@ -171,7 +171,7 @@ Public Module modFunction
         If Not Leer Then
             If TypeOf (pValue) Is String Then
                 Leer = (pValue.Trim = String.Empty)
-            ElseIf TypeOf (pValue) Is DateTime OrElse TypeOf (pValue) Is DateTime Then
+            ElseIf TypeOf (pValue) Is DateTime Then
                 ' A DateTime always passes IsDate, so dates never count as blank.
                 Leer = Not IsDate(pValue)
             Else

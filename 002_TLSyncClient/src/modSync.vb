@@ -59,8 +59,6 @@ Public Module modSync
         Try
             Proxy = New_svc_TLSync(pConfig, pServiceURL)
             GetSessionCode = Proxy.GetSessionCode
-        Catch ex As Exception
-            Throw
         Finally
             If Not Proxy Is Nothing Then
                 Proxy.Dispose()
